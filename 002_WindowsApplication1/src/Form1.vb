@@ -105,7 +105,7 @@ Public Class Form1
         End If
         lstboxMsg.Items.Add(String.Format("Write storage Successfuflly!"))
 
-        Dim DataRbuf(16) As Byte
+        Dim DataRbuf(64) As Byte
         ' Reads back from offset 0, where the write above started.
         res = NoxApi.NoxReadStorage(NoxIds(0), 0, DataRbuf(0))
 
