@@ -61,13 +61,13 @@ namespace Nox2DotNet2Lib
 					continue;
 				}
 				string uid = entry.Substring(0, eq);
-				Key key = keys.Find(k => k.Uid == uid);
-				if (key == null) {
-					key = new Key { Uid = uid };
-					keys.Add(key);
+				int index = keys.FindIndex(k => k.Uid == uid);
+				if (index < 0) {
+					index = keys.Count;
+					keys.Add(new Key { Uid = uid });
 				}
-				key.Code = entry.Substring(eq + 1);
-				handles[found++] = keys.IndexOf(key) + 1;
+				keys[index].Code = entry.Substring(eq + 1);
+				handles[found++] = index + 1;
 			}
 			count[0] = found;
 			return found == 0 ? Fail(ErrNoKey) : 0;
