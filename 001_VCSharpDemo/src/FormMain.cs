@@ -49,7 +49,7 @@ namespace VCSharpDemo
 			listMsg.Items.Add(String.Format("GetUID  Successfuflly!"));
 			string strCode = "<NOX_OPEN_CODE>";
 			// The key is opened with the access code before any storage or memory call; each
-			// failing step lists the last error code and skips the rest.
+			// failing step lists the last error code and skips the rest, closing the key once it is open.
 			if (0 != noxApi.NoxOpen(handle[0], strCode)) {
 				listMsg.Items.Add(String.Format("NoxOpen fail, error code = {0}", noxApi.NoxGetLastError()));
 				return;
@@ -57,13 +57,14 @@ namespace VCSharpDemo
 			listMsg.Items.Add(String.Format("Open Key Successfuflly!"));
 
 			byte[] toWrite = new byte[64];
-			for (byte i = 0; i < 63; ++i) {
+			for (byte i = 0; i < 64; ++i) {
 				toWrite[i] = i;
 			}
 			// Writes 64 bytes at offset 0; the read below uses the same offset and length, so it
 			// covers the same region.
 			if (0 != noxApi.NoxWriteStorage(handle[0], 0, toWrite)) {
 				listMsg.Items.Add(String.Format("Write storage fail, error code = {0}", noxApi.NoxGetLastError()));
+				noxApi.NoxClose(handle[0]);
 				return;
 			}
 			listMsg.Items.Add(String.Format("Write storage Successfuflly!"));
@@ -71,6 +72,7 @@ namespace VCSharpDemo
 			byte[] toRead = new byte[64];
 			if (0 != noxApi.NoxReadStorage(handle[0], 0, toRead)) {
 				listMsg.Items.Add(String.Format("Read storage fail, error code = {0}", noxApi.NoxGetLastError()));
+				noxApi.NoxClose(handle[0]);
 				return;
 			}
 			listMsg.Items.Add(String.Format("Read storage Successfuflly!")); 
@@ -79,6 +81,7 @@ namespace VCSharpDemo
             // Memory is written and read back as 8 bytes.
             if (0 != noxApi.NoxWriteMem(handle[0], memBuf)) {
 				listMsg.Items.Add(String.Format("Write Memory fail, error code = {0}", noxApi.NoxGetLastError()));
+				noxApi.NoxClose(handle[0]);
 				return;
 			}
 			listMsg.Items.Add(String.Format("Write Memory Successfuflly!"));
@@ -88,11 +91,12 @@ namespace VCSharpDemo
             if (0 != noxApi.NoxReadMem(handle[0], memRead))
             {
 				listMsg.Items.Add(String.Format("Read Memory fail, error code = {0}", noxApi.NoxGetLastError()));
+				noxApi.NoxClose(handle[0]);
 				return;
 			}
 			listMsg.Items.Add(String.Format("Read Memory Successfuflly!"));
 
-			// Reached only when every earlier step succeeded.
+			// "Closed!" is listed only when every earlier step succeeded.
 			noxApi.NoxClose(handle[0]);
 			listMsg.Items.Add(String.Format("Closed!"));
 

@@ -77,6 +77,7 @@ Public Class Form1
         res = NoxApi.NoxWriteMem(NoxIds(0), dmwbuf(0))
         If 0 <> res Then
             lstboxMsg.Items.Add(String.Format("Write Memory fail, error code = {0}", NoxApi.NoxGetLastError))
+            NoxApi.NoxClose(NoxIds(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write Memory Successfuflly!"))
@@ -84,6 +85,7 @@ Public Class Form1
         res = NoxApi.NoxReadMem(NoxIds(0), dmrbuf(0))
         If 0 <> res Then
             lstboxMsg.Items.Add(String.Format("Read Memory fail, error code = {0}", NoxApi.NoxGetLastError))
+            NoxApi.NoxClose(NoxIds(0))
             Exit Sub
         End If
 
@@ -101,6 +103,7 @@ Public Class Form1
 
         If 0 <> res Then
             lstboxMsg.Items.Add(String.Format("Write storage fail, error code = {0}", NoxApi.NoxGetLastError))
+            NoxApi.NoxClose(NoxIds(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write storage Successfuflly!"))
@@ -111,6 +114,7 @@ Public Class Form1
 
         If 0 <> res Then
             lstboxMsg.Items.Add(String.Format("Read storage fail, error code = {0}", NoxApi.NoxGetLastError))
+            NoxApi.NoxClose(NoxIds(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Read storage Successfuflly!"))

@@ -75,6 +75,7 @@ Public Class FormMain
         nRetCode = noxApi.NoxWriteMem(uid(0), MemWriteTmp)
         If (0 <> nRetCode) Then
             lstboxMsg.Items.Add(String.Format("Write Memory fail, error code = {0}", noxApi.NoxGetLastError()))
+            noxApi.NoxClose(uid(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write Memory Successfuflly!"))
@@ -86,6 +87,7 @@ Public Class FormMain
         nRetCode = noxApi.NoxReadMem(uid(0), MemReadTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Read Memory fail, error code = {0}", noxApi.NoxGetLastError()))
+            noxApi.NoxClose(uid(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Read Memory Successfuflly!"))
@@ -101,6 +103,7 @@ Public Class FormMain
         nRetCode = noxApi.NoxWriteStorage(uid(0), 0, StoreWriteTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Write storage fail, error code = {0}", noxApi.NoxGetLastError()))
+            noxApi.NoxClose(uid(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write storage Successfuflly!"))
@@ -112,6 +115,7 @@ Public Class FormMain
         nRetCode = noxApi.NoxReadStorage(uid(0), 0, StoreReadTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Read storage fail, error code = {0}", noxApi.NoxGetLastError()))
+            noxApi.NoxClose(uid(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Read storage Successfuflly!"))
