@@ -60,7 +60,7 @@ Public Class FormMain
 
         '记忆空间大小为8 bytes
         '首先来定义写入的数据
-        MemWriteTmp = New Byte(Fix(8)) {}
+        MemWriteTmp = New Byte(8) {}
 
         MemWriteTmp(0) = 1
         MemWriteTmp(1) = 2
@@ -81,7 +81,7 @@ Public Class FormMain
         lstboxMsg.Items.Add(String.Format("Write Memory Successfuflly!"))
 
         '定义用于保存从key读出数据的数组
-        MemReadTmp = New Byte(Fix(8)) {}
+        MemReadTmp = New Byte(8) {}
 
         '读回写入的数据
         nRetCode = noxApi.NoxReadMem(uid(0), MemReadTmp)
@@ -92,7 +92,7 @@ Public Class FormMain
         End If
         lstboxMsg.Items.Add(String.Format("Read Memory Successfuflly!"))
 
-        StoreWriteTmp = New Byte(Fix(64)) {}
+        StoreWriteTmp = New Byte(64) {}
 
         ' Values 0 to 63 fit a Byte, so CByte cannot overflow; the read-back can be matched
         ' against this pattern.
@@ -109,7 +109,7 @@ Public Class FormMain
         lstboxMsg.Items.Add(String.Format("Write storage Successfuflly!"))
 
         '定义用于保存从key读出数据的数组
-        StoreReadTmp = New Byte(Fix(64)) {}
+        StoreReadTmp = New Byte(64) {}
 
         '读回写入的数据 Offset = 0, size = 64 Bytes
         nRetCode = noxApi.NoxReadStorage(uid(0), 0, StoreReadTmp)
