@@ -2,13 +2,13 @@ Public Class FormMain
     Private noxApi As New Nox2DotNet2Lib.Nox2AppApis
     Private Sub btnDemo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDemo.Click
         Dim Count As Integer = 0
-        ' NoxFind fills uid; every later call addresses only uid(0), the first key found.
-        Dim uid(8) As Integer
+        ' NoxFind fills handle; every later call addresses only handle(0), the first key found.
+        Dim handle(8) As Integer
         ' NoxFind puts the number of keys found in nfindCount(0), which is logged below.
         Dim nfindCount(1) As Integer
 
         '查找所有Nox Key
-        Count = noxApi.NoxFind(-1, uid, nfindCount)
+        Count = noxApi.NoxFind(-1, handle, nfindCount)
         ' Any non-zero return is logged as no keys found and ends the demo before any key is
         ' touched.
         If Not Count = 0 Then
@@ -25,7 +25,7 @@ Public Class FormMain
         Dim nRetCode As Integer
 
         '70bit UID 的返回值. UID 全球唯一, 包含了客户信息.
-        Count = noxApi.NoxGetUID(uid(0), uidString)
+        Count = noxApi.NoxGetUID(handle(0), uidString)
         ' On failure the return value is only checked against 0; the error code shown comes from
         ' NoxGetLastError.
         If Not Count = 0 Then
@@ -43,7 +43,7 @@ Public Class FormMain
         '产生128bit的KeyId. 用于加密从Nox Key读出的数据.
         Dim caKeyId As String = "YOUR_128BIT_KEY_ID_HEX"
         '打开key.
-        nRetCode = noxApi.NoxOpen(uid(0), caKeyId)
+        nRetCode = noxApi.NoxOpen(handle(0), caKeyId)
         ' Memory and storage calls below all follow a successful NoxOpen with this key ID.
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("NoxOpen fail, error code = {0}", noxApi.NoxGetLastError()))
@@ -72,10 +72,10 @@ Public Class FormMain
         MemWriteTmp(7) = 8
 
         '写数据 Offset = 0, size = 8 Bytes
-        nRetCode = noxApi.NoxWriteMem(uid(0), MemWriteTmp)
+        nRetCode = noxApi.NoxWriteMem(handle(0), MemWriteTmp)
         If (0 <> nRetCode) Then
             lstboxMsg.Items.Add(String.Format("Write Memory fail, error code = {0}", noxApi.NoxGetLastError()))
-            noxApi.NoxClose(uid(0))
+            noxApi.NoxClose(handle(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write Memory Successfuflly!"))
@@ -84,10 +84,10 @@ Public Class FormMain
         MemReadTmp = New Byte(8) {}
 
         '读回写入的数据
-        nRetCode = noxApi.NoxReadMem(uid(0), MemReadTmp)
+        nRetCode = noxApi.NoxReadMem(handle(0), MemReadTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Read Memory fail, error code = {0}", noxApi.NoxGetLastError()))
-            noxApi.NoxClose(uid(0))
+            noxApi.NoxClose(handle(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Read Memory Successfuflly!"))
@@ -100,10 +100,10 @@ Public Class FormMain
             StoreWriteTmp(k) = CByte(k)
         Next k
         '写数据 Offset = 0, size = 64 Bytes
-        nRetCode = noxApi.NoxWriteStorage(uid(0), 0, StoreWriteTmp)
+        nRetCode = noxApi.NoxWriteStorage(handle(0), 0, StoreWriteTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Write storage fail, error code = {0}", noxApi.NoxGetLastError()))
-            noxApi.NoxClose(uid(0))
+            noxApi.NoxClose(handle(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Write storage Successfuflly!"))
@@ -112,16 +112,16 @@ Public Class FormMain
         StoreReadTmp = New Byte(64) {}
 
         '读回写入的数据 Offset = 0, size = 64 Bytes
-        nRetCode = noxApi.NoxReadStorage(uid(0), 0, StoreReadTmp)
+        nRetCode = noxApi.NoxReadStorage(handle(0), 0, StoreReadTmp)
         If Not nRetCode = 0 Then
             lstboxMsg.Items.Add(String.Format("Read storage fail, error code = {0}", noxApi.NoxGetLastError()))
-            noxApi.NoxClose(uid(0))
+            noxApi.NoxClose(handle(0))
             Exit Sub
         End If
         lstboxMsg.Items.Add(String.Format("Read storage Successfuflly!"))
 
         '关闭Key.
-        noxApi.NoxClose(uid(0))
+        noxApi.NoxClose(handle(0))
         lstboxMsg.Items.Add(String.Format("Closed!"))
     End Sub
 End Class
