@@ -1,17 +1,17 @@
 Public Class FormMain
     Private noxApi As New Nox2DotNet2Lib.Nox2AppApis
     Private Sub btnDemo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDemo.Click
-        Dim Count As Integer = 0
+        Dim nRetCode As Integer = 0
         ' NoxFind fills handle; every later call addresses only handle(0), the first key found.
         Dim handle(8) As Integer
         ' NoxFind puts the number of keys found in nfindCount(0), which is logged below.
         Dim nfindCount(1) As Integer
 
         '查找所有Nox Key
-        Count = noxApi.NoxFind(-1, handle, nfindCount)
+        nRetCode = noxApi.NoxFind(-1, handle, nfindCount)
         ' Any non-zero return is logged as no keys found and ends the demo before any key is
         ' touched.
-        If Not Count = 0 Then
+        If Not nRetCode = 0 Then
             lstboxMsg.Items.Add("Not Found Nox Keys!")
             Exit Sub
         Else
@@ -22,13 +22,12 @@ Public Class FormMain
         Dim uidString() As SByte = New SByte(32) {}
         Dim tempStr As String
         Dim i As Long = 0
-        Dim nRetCode As Integer
 
         '70bit UID 的返回值. UID 全球唯一, 包含了客户信息.
-        Count = noxApi.NoxGetUID(handle(0), uidString)
+        nRetCode = noxApi.NoxGetUID(handle(0), uidString)
         ' On failure the return value is only checked against 0; the error code shown comes from
         ' NoxGetLastError.
-        If Not Count = 0 Then
+        If Not nRetCode = 0 Then
             '错误代码, 查帮助文档.
             lstboxMsg.Items.Add(String.Format("GetUID fail, error code = {0}", noxApi.NoxGetLastError()))
             Exit Sub
